@@ -175,7 +175,7 @@ Public Class Main
                                   "対象フォルダ選択", _
                                   "C:\", _
                                   Me _
-                                  ) & "\"
+                                  ) & IO.Path.DirectorySeparatorChar
     End Sub
 
     ''' <summary>
@@ -336,7 +336,7 @@ Public Class Main
             ' The index lists every matching file in the sitemap folder, including files left by
             ' earlier runs, not only the pages written just now.
             fileArray.AddRange(System.IO.Directory.GetFiles( _
-                                           System.IO.Directory.GetCurrentDirectory() & "\sitemap\", _
+                                           System.IO.Directory.GetCurrentDirectory() & "\sitemap" & IO.Path.DirectorySeparatorChar, _
                                            format, _
                                            System.IO.SearchOption.AllDirectories _
                                            ))
@@ -347,7 +347,7 @@ Public Class Main
             For Each file2 In fileArray
                 ' "sitemap*.xml" also matches the index file itself, so it is skipped here.
                 If InStr(file2, "sitemapindex.xml") = 0 Then
-                    Dim url As String = Replace(Replace(file2, System.IO.Directory.GetCurrentDirectory() & "\sitemap\", Me.WEBAddress.Text), "\", "/")
+                    Dim url As String = Replace(Replace(file2, System.IO.Directory.GetCurrentDirectory() & "\sitemap" & IO.Path.DirectorySeparatorChar, Me.WEBAddress.Text), "\", "/")
                     syntax.AppendLine("<sitemap>")
                     syntax.Append("<loc>")
                     syntax.Append(url)
@@ -524,11 +524,11 @@ Public Class Main
         If Not Strings.Right(Me.WEBAddress.Text, 1) = "/" Then
             Me.WEBAddress.Text = Me.WEBAddress.Text & "/"
         End If
-        If Not Strings.Right(Me.FolderPass.Text, 1) = "\" Then
-            Me.FolderPass.Text = Me.FolderPass.Text & "\"
+        If Not Strings.Right(Me.FolderPass.Text, 1) = IO.Path.DirectorySeparatorChar Then
+            Me.FolderPass.Text = Me.FolderPass.Text & IO.Path.DirectorySeparatorChar
         End If
-        ' Empty folder text becomes "" again rather than "\".
-        If Me.FolderPass.Text = "\" Then
+        ' Empty folder text becomes "" again rather than a lone separator.
+        If Me.FolderPass.Text = IO.Path.DirectorySeparatorChar Then
             Me.FolderPass.Text = ""
         End If
         If Me.WEBAddress.Text = "/" Then
