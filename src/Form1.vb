@@ -25,7 +25,7 @@ Public Class Form1
         For Each file As FileInfo In dir.GetFiles("*.html")
             Dim file_loc As String = Path.Combine(dirPath, file.Name)
             sb.AppendLine("<url>")
-            sb.AppendLine(String.Format("   <loc>{0}</loc>", file_loc))
+            sb.AppendLine(String.Format("   <loc>{0}</loc>", System.Security.SecurityElement.Escape(file_loc)))
             ' The "u" format gives UTC as "yyyy-MM-dd HH:mm:ssZ"; swapping the space for T yields
             ' "yyyy-MM-ddTHH:mm:ssZ".
             sb.AppendLine(String.Format("   <lastmod>{0}</lastmod>", file.LastWriteTimeUtc.ToString("u").Replace(" ", "T")))

@@ -94,6 +94,10 @@ Public Class Main
     ''' </summary>
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
+            ' The label is created before any setting is read, so a failed read still leaves Make
+            ' and MakeIndex a status label to update.
+            label = New ToolStripStatusLabel()
+            StatusBar.Items.Add(label)
 
             Dim myfunc As New MyFunc
             Dim xmlFile As String = myfunc.AppPath(XML_FILE)
@@ -141,12 +145,6 @@ Public Class Main
             xml.Close()
             myfunc.Close()
 
-            ' The label is created only after every setting has been read. If reading throws
-            ' first, label stays Nothing, and Make and MakeIndex then return False at their first
-            ' status update.
-            label = New ToolStripStatusLabel()
-            StatusBar.Items.Add(label)
-
         Catch ex As Exception
             MessageBox.Show("設定ファイル読込に失敗しました。")
         End Try
@@ -189,7 +187,7 @@ Public Class Main
             Me.label.Text = "ファイル一覧取得中．．"
             System.Windows.Forms.Application.DoEvents()
             Dim fileArray As ArrayList = New ArrayList()
-            getFileArray(Me.FolderPass.Text, fileArray)
+            If Not getFileArray(Me.FolderPass.Text, fileArray) Then Return (False)
             ' In Make, cnt counts only written URLs and serves just for progress.
             Dim cnt As Integer = 1
             Dim syntax As StringBuilder = New StringBuilder()
@@ -206,7 +204,7 @@ Public Class Main
                     Dim url As String = Replace(Replace(file, Me.FolderPass.Text, Me.WEBAddress.Text), "\", "/")
                     syntax.AppendLine("<url>")
                     syntax.Append("<loc>")
-                    syntax.Append(url)
+                    syntax.Append(System.Security.SecurityElement.Escape(url))
                     syntax.AppendLine("</loc>")
                     syntax.Append("<lastmod>")
                     ' GetLastWriteTime returns local time, so the "o" format includes the local
@@ -258,7 +256,7 @@ Public Class Main
             Me.label.Text = "ファイル一覧取得中．．"
             System.Windows.Forms.Application.DoEvents()
             Dim fileArray As ArrayList = New ArrayList()
-            getFileArray(Me.FolderPass.Text, fileArray)
+            If Not getFileArray(Me.FolderPass.Text, fileArray) Then Return (False)
             Dim cnt As Integer = 1
             ' The page number forms the file names sitemap1.xml, sitemap2.xml and so on.
             Dim page As Integer = 1
@@ -278,7 +276,7 @@ Public Class Main
                     Dim url As String = Replace(Replace(file, Me.FolderPass.Text, Me.WEBAddress.Text), "\", "/")
                     syntax.AppendLine("<url>")
                     syntax.Append("<loc>")
-                    syntax.Append(url)
+                    syntax.Append(System.Security.SecurityElement.Escape(url))
                     syntax.AppendLine("</loc>")
                     syntax.Append("<lastmod>")
                     syntax.Append(IO.File.GetLastWriteTime(file).ToString("o"))
@@ -466,14 +464,14 @@ Public Class Main
                                    ))
             End If
             ' Directory.GetFiles treats a three-letter extension pattern such as "*.htm" as also
-            ' matching longer extensions like ".html", so with both boxes checked a page is listed
-            ' twice.
+            ' matching longer extensions like ".html", so only names that end in the pattern itself
+            ' are kept, and with both boxes checked no page is listed twice.
             If (Me.htm.Checked = True) Then
-                array.AddRange(System.IO.Directory.GetFiles( _
+                array.AddRange(System.Array.FindAll(System.IO.Directory.GetFiles( _
                                   pass, _
                                   Me.htm.Text, _
                                   System.IO.SearchOption.AllDirectories _
-                                  ))
+                                  ), Function(f) LCase(f) Like LCase(Me.htm.Text)))
             End If
             If (Me.pdf.Checked = True) Then
                 array.AddRange(System.IO.Directory.GetFiles( _

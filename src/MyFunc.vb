@@ -417,12 +417,13 @@ Public Class MyFunc
 
             If LenB(Stream) > ByteS Then
                 Math.DivRem(LenB(Stream), ByteS, DivN)
+                byteStart = 1
 
                 For SL = 1 To (LenB(Stream) - DivN) / ByteS
                     Sb.Append(MidB(Stream, byteStart, ByteS)).Append(vbCrLf).Append(Lap)
                 Next
 
-                Sb.Append(MidB(Stream, SL * ByteS - ByteS, 0))
+                Sb.Append(MidB(Stream, byteStart, 0))
             Else
                 Sb.Append(Stream)
             End If
@@ -557,7 +558,9 @@ Public Class MyFunc
 
             '処理の終わるまで待機
             If WaitFlg = 1 Then
-                ' Only WaitFlg 1 waits. Any other value returns right after the start.
+                ' Only WaitFlg 1 waits. Any other value returns right after the start. The output
+                ' is read to its end first, or a batch that fills the pipe would never finish.
+                p.StandardOutput.ReadToEnd()
                 p.WaitForExit()
             End If
 
@@ -572,10 +575,10 @@ Public Class MyFunc
         ' True only when the TCP connection completes. An unreachable host blocks until the system
         ' connect timeout.
         Try
-            Dim Sock As New TcpClient()
+            Using Sock As New TcpClient()
 
-            Sock.Connect(IpAddr, Port)
-            Sock.Close()
+                Sock.Connect(IpAddr, Port)
+            End Using
 
             Return True
 
@@ -628,14 +631,14 @@ Public Class MyFunc
                     StrationN = PBase.GetValue(SubKey)
 
                     If StrationN <> Nothing Then
+                        RetValuse = StrationN
+                        PBase.Close()
                         Exit Sub
                     End If
                 Next
 
-                BaseKey = BaseKey & "\" & psub
-
                 'ループ処理の実行
-                GetRegValue(BaseKey, SubKey, RetValuse)
+                GetRegValue(BaseKey & "\" & psub, SubKey, RetValuse)
             Next
 
             For Each pvalue In VK
@@ -643,6 +646,7 @@ Public Class MyFunc
 
                 If StrationN <> Nothing Then
                     RetValuse = StrationN
+                    PBase.Close()
                     Exit Sub
                 End If
             Next

@@ -31,6 +31,7 @@ Public Class XmlValue
 
         Catch ex As Exception
 
+            If XmlWriterObj IsNot Nothing Then XmlWriterObj.Close()
             MyFuncObj = New MyFunc
             MyFuncObj.CreateLog("Exception," & Me.GetType.ToString & ".SetDocument," & ex.Message, Nothing)
             MyFuncObj.Close()
@@ -76,6 +77,7 @@ Public Class XmlValue
 
         Catch ex As Exception
 
+            If FileStreamObj IsNot Nothing Then FileStreamObj.Close()
             MyFuncObj = New MyFunc
             MyFuncObj.CreateLog("Exception," & Me.GetType.ToString & ".SetElement," & ex.Message, Nothing)
             MyFuncObj.Close()
@@ -110,6 +112,7 @@ Public Class XmlValue
 
         Catch ex As Exception
 
+            If FileStreamObj IsNot Nothing Then FileStreamObj.Close()
             MyFuncObj = New MyFunc
             MyFuncObj.CreateLog("Exception," & Me.GetType.ToString & ".SetValue," & ex.Message, Nothing)
             MyFuncObj.Close()
@@ -138,7 +141,7 @@ Public Class XmlValue
             XmlNodeListObj = XmlDocumentObj.SelectNodes(XmlElementPass)
             XmlValue = Nothing
             For Each XmlNodeObj In XmlNodeListObj
-                If XmlValue = Nothing Then
+                If XmlValue Is Nothing Then
                     XmlValue = XmlNodeObj.InnerText
                 Else
                     XmlValue = XmlValue & Environment.NewLine & XmlNodeObj.InnerText

@@ -38,7 +38,7 @@ Public Class Form1Tests
         For Each folder As String In {"sub/deep", "empty"}
             Directory.CreateDirectory(Path.Combine(root, folder))
         Next
-        For Each page As String In {"a.html", "b.html", "notes.txt", "sub/c.html", "sub/deep/d.html"}
+        For Each page As String In {"a.html", "R&D.html", "notes.txt", "sub/c.html", "sub/deep/d.html"}
             File.WriteAllText(Path.Combine(root, page), "")
         Next
         File.WriteAllText(Path.Combine(root, "sitemap.xml"), "old")
@@ -49,7 +49,7 @@ Public Class Form1Tests
             form.btnBuildSitemaps.PerformClick()
         End Using
         Assert.AreEqual(1, DialogsAnswered)
-        For Each listed As String() In {({"", "a.html", "b.html"}), ({"sub", "c.html"}), ({"sub/deep", "d.html"}), ({"empty"})}
+        For Each listed As String() In {({"", "a.html", "R&D.html"}), ({"sub", "c.html"}), ({"sub/deep", "d.html"}), ({"empty"})}
             Dim folder As String = Path.Combine(root, listed(0))
             Dim xml As New XmlDocument
             xml.Load(Path.Combine(folder, "sitemap.xml"))

@@ -9,6 +9,7 @@ Public Class SitemapTests
 
     Private Shared ReadOnly SitePages As String() = { _
         "http://www.example.com/index.html", _
+        "http://www.example.com/Q&A.html", _
         "http://www.example.com/sub/page.html", _
         "http://www.example.com/sub/doc.pdf"}
     Private site As String
@@ -17,7 +18,7 @@ Public Class SitemapTests
     Public Sub MakeSite()
         site = Path.Combine(WorkFolder, "site")
         Directory.CreateDirectory(Path.Combine(site, "sub"))
-        For Each page As String In {"index.html", "skip.html", "sub/page.html", "sub/doc.pdf", "sub/notes.txt"}
+        For Each page As String In {"index.html", "Q&A.html", "skip.html", "sub/page.html", "sub/doc.pdf", "sub/notes.txt"}
             File.WriteAllText(Path.Combine(site, page), "")
         Next
     End Sub
@@ -53,7 +54,7 @@ Public Class SitemapTests
         End Using
         Dim xml As XmlDocument = Sitemap("sitemap.xml")
         CollectionAssert.AreEquivalent(SitePages, Texts(xml, "loc"))
-        Assert.AreEqual(3, Texts(xml, "lastmod").Count(Function(t) DateTime.TryParse(t, Nothing)))
+        Assert.AreEqual(SitePages.Length, Texts(xml, "lastmod").Count(Function(t) DateTime.TryParse(t, Nothing)))
     End Sub
 
     <Test>
@@ -93,15 +94,16 @@ Public Class SitemapTests
     End Sub
 
     <Test>
-    Public Sub RunFailsWithoutWritingOnBadCountOrNoSitemapFolder()
+    Public Sub RunFailsWithoutWritingOnBadCountOrMissingFolder()
         For Each run As String In {"Make", "MakeIndex"}
-            For Each counter As String In {"0", "count", "1"}
-                ' A good count fails too once the sitemap folder is gone.
-                If counter = "1" Then Directory.Delete(SitemapFolder)
+            For Each fault As String In {"0", "count", "no site", "no sitemap folder"}
+                ' A good count fails too when the site or the sitemap folder is missing.
+                If fault = "no sitemap folder" Then Directory.Delete(SitemapFolder)
                 Using form As Main = OpenMain(False, False)
-                    form.Counter.Text = counter
+                    form.Counter.Text = If(fault.StartsWith("no"), "1", fault)
+                    If fault = "no site" Then form.FolderPass.Text = Path.Combine(site, "gone")
                     Assert.IsFalse(GetType(Main).GetMethod(run, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, Nothing), _
-                                   run & " with count " & counter)
+                                   run & " with " & fault)
                 End Using
                 Assert.IsEmpty(Directory.GetFiles(WorkFolder, "sitemap*.xml", SearchOption.AllDirectories))
             Next
