@@ -576,7 +576,6 @@ Public Class MyFunc
         ' connect timeout.
         Try
             Using Sock As New TcpClient()
-
                 Sock.Connect(IpAddr, Port)
             End Using
 
