@@ -21,15 +21,16 @@ Public Class MyFuncTests
                 key.CreateSubKey(subkey).SetValue("In" & subkey, subkey & " value")
             Next
         End Using
+        Dim func As New MyFunc
         Try
             For Each subkey As String In {"a", "b"}
                 Dim found As String = Nothing
-                Call New MyFunc().GetRegValue(base, "In" & subkey, found)
+                func.GetRegValue(base, "In" & subkey, found)
                 Assert.AreEqual(subkey & " value", found)
             Next
             Registry.LocalMachine.OpenSubKey(base, True).SetValue("Ina", "base value")
             Dim inBase As String = Nothing
-            Call New MyFunc().GetRegValue(base, "Ina", inBase)
+            func.GetRegValue(base, "Ina", inBase)
             Assert.AreEqual("base value", inBase)
         Finally
             Registry.LocalMachine.DeleteSubKeyTree(base)
