@@ -31,7 +31,7 @@ Public Class Main
     ''' <summary>
     ''' フォームクロージング処理
     ''' </summary>
-    Private Sub Main_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FormClosing
+    Private Sub Main_FormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FormClosing
         Try
             ' Normalising the separators first means the saved paths always carry trailing
             ' separators.
