@@ -611,40 +611,40 @@ Public Class MyFunc
         End Try
     End Function
     'レジストリの取得　Ｏｋ
-    Public Sub GetRegValue(ByVal BaseKey As String, ByVal SubKey As String, ByRef RetValuse As String)
+    Public Sub GetRegValue(ByVal BaseKey As String, ByVal ValueName As String, ByRef RetValue As String)
         Try
             Dim PBase As Microsoft.Win32.RegistryKey
-            ' Opened read-only under HKEY_LOCAL_MACHINE. Any failure is swallowed and RetValuse
+            ' Opened read-only under HKEY_LOCAL_MACHINE. Any failure is swallowed and RetValue
             ' keeps the value passed in.
             PBase = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(BaseKey, False)
 
             Dim SK As String() = PBase.GetSubKeyNames
             Dim VK As String() = PBase.GetValueNames
-            Dim StrationN As String
+            Dim Value As String
 
             Dim psub As String = Nothing
             Dim pvalue As String = Nothing
 
             For Each psub In SK
                 For Each pvalue In VK
-                    StrationN = PBase.GetValue(SubKey)
+                    Value = PBase.GetValue(ValueName)
 
-                    If StrationN <> Nothing Then
-                        RetValuse = StrationN
+                    If Value <> Nothing Then
+                        RetValue = Value
                         PBase.Close()
                         Exit Sub
                     End If
                 Next
 
                 'ループ処理の実行
-                GetRegValue(BaseKey & "\" & psub, SubKey, RetValuse)
+                GetRegValue(BaseKey & "\" & psub, ValueName, RetValue)
             Next
 
             For Each pvalue In VK
-                StrationN = PBase.GetValue(SubKey)
+                Value = PBase.GetValue(ValueName)
 
-                If StrationN <> Nothing Then
-                    RetValuse = StrationN
+                If Value <> Nothing Then
+                    RetValue = Value
                     PBase.Close()
                     Exit Sub
                 End If
