@@ -297,13 +297,13 @@ Public Class Main
                 ' adding 1 below makes the next file start a fresh header.
                 If cnt = 49999 Then
                     syntax.AppendLine("</urlset>")
-                    Dim _pass As String = _
+                    Dim pass As String = _
                         System.IO.Directory.GetCurrentDirectory() & "\sitemap\sitemap" & page.ToString() & ".xml"
                     Dim sw As StreamWriter = _
-                        New StreamWriter(_pass, False, enc)
+                        New StreamWriter(pass, False, enc)
                     sw.Write(syntax)
                     sw.Close()
-                    Compress(_pass)
+                    Compress(pass)
                     cnt = 0
                     page += 1
                 End If
@@ -315,13 +315,13 @@ Public Class Main
             ' writes nothing here.
             If fileArray.Count Mod 49999 > 0 Then
                 syntax.AppendLine("</urlset>")
-                Dim _pass As String = _
+                Dim pass As String = _
                     System.IO.Directory.GetCurrentDirectory() & "\sitemap\sitemap" & page.ToString() & ".xml"
                 Dim sw As StreamWriter = _
-                    New StreamWriter(_pass, False, enc)
+                    New StreamWriter(pass, False, enc)
                 sw.Write(syntax)
                 sw.Close()
-                Compress(_pass)
+                Compress(pass)
             End If
             ' fileArray is reused to hold the list of written sitemap files.
             fileArray.Clear()
@@ -341,29 +341,29 @@ Public Class Main
             syntax.Length = 0
             syntax.AppendLine("<?xml version=""1.0"" encoding=""UTF-8""?>")
             syntax.AppendLine("<sitemapindex xmlns=""http://www.sitemaps.org/schemas/sitemap/0.9"">")
-            Dim file2 As Object
-            For Each file2 In fileArray
+            Dim sitemapFile As Object
+            For Each sitemapFile In fileArray
                 ' "sitemap*.xml" also matches the index file itself, so it is skipped here.
-                If InStr(file2, "sitemapindex.xml") = 0 Then
-                    Dim url As String = Replace(Replace(file2, System.IO.Directory.GetCurrentDirectory() & "\sitemap" & IO.Path.DirectorySeparatorChar, Me.WEBAddress.Text), "\", "/")
+                If InStr(sitemapFile, "sitemapindex.xml") = 0 Then
+                    Dim url As String = Replace(Replace(sitemapFile, System.IO.Directory.GetCurrentDirectory() & "\sitemap" & IO.Path.DirectorySeparatorChar, Me.WEBAddress.Text), "\", "/")
                     syntax.AppendLine("<sitemap>")
                     syntax.Append("<loc>")
                     syntax.Append(url)
                     syntax.AppendLine("</loc>")
                     syntax.Append("<lastmod>")
-                    syntax.Append(IO.File.GetLastWriteTime(file2).ToString("o"))
+                    syntax.Append(IO.File.GetLastWriteTime(sitemapFile).ToString("o"))
                     syntax.AppendLine("</lastmod>")
                     syntax.AppendLine("</sitemap>")
                 End If
             Next
             syntax.AppendLine("</sitemapindex>")
-            Dim pass2 As String = _
+            Dim indexPass As String = _
                 System.IO.Directory.GetCurrentDirectory() & "\sitemap\sitemapindex.xml"
-            Dim sw2 As StreamWriter = _
-                New StreamWriter(pass2, False, enc)
+            Dim indexWriter As StreamWriter = _
+                New StreamWriter(indexPass, False, enc)
             ' The index file itself is never compressed.
-            sw2.Write(syntax)
-            sw2.Close()
+            indexWriter.Write(syntax)
+            indexWriter.Close()
             Me.label.Text = "処理が完了しました。"
             Return (True)
         Catch ex As Exception
