@@ -385,13 +385,12 @@ Public Class Main
             End If
             Me.label.Text = "ファイル圧縮中．．"
             System.Windows.Forms.Application.DoEvents()
-            Dim inFile As String = xmlpass
             Dim outFs As FileStream
-            Dim outFile As String = inFile & ".gz"
+            Dim outFile As String = xmlpass & ".gz"
             outFs = New FileStream(outFile, FileMode.Create)
-            Dim gzip As GZipStream = New GZipStream(CType(outFs, Stream), CompressionMode.Compress)
+            Dim gzip As GZipStream = New GZipStream(outFs, CompressionMode.Compress)
             Dim inFs As FileStream = New FileStream( _
-                inFile, _
+                xmlpass, _
                 FileMode.Open, _
                 FileAccess.Read _
                 )
