@@ -169,7 +169,7 @@ Public Class Main
 
     Private Sub FolderNavi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FolderNavi.Click
         Dim myfunc As New MyFuncForm
-        Me.FolderPass.Text = myfunc.BrouseFolder( _
+        Me.FolderPass.Text = myfunc.BrowseFolder( _
                                   "対象フォルダ選択", _
                                   "C:\", _
                                   Me _

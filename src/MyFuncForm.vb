@@ -70,7 +70,7 @@ Public Class MyFuncForm
         End Try
     End Function
     'フォルダダイアログ
-    Public Function BrouseFolder(ByVal Description As String, ByVal FolderName As String, ByVal Frm As Form) As String
+    Public Function BrowseFolder(ByVal Description As String, ByVal FolderName As String, ByVal Frm As Form) As String
         Try
             Dim Dialog As New FolderBrowserDialog()
 
@@ -91,7 +91,7 @@ Public Class MyFuncForm
 
         Catch ex As Exception
             Dim logFunc As New MyFunc
-            logFunc.CreateLog("Exception," & Me.GetType.ToString & ".BrouseFolder," & ex.Message)
+            logFunc.CreateLog("Exception," & Me.GetType.ToString & ".BrowseFolder," & ex.Message)
             Return Nothing
         End Try
     End Function
