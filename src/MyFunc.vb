@@ -592,7 +592,7 @@ Public Class MyFunc
         Try
             Dim Iph As IPHostEntry = Dns.GetHostEntry(Adr)
 
-            If Iph.HostName.ToString = Adr Then
+            If Iph.HostName = Adr Then
                 Return Nothing
             End If
 
